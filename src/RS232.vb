@@ -185,12 +185,13 @@ Public Class RS232
                 Do
                     ' Line mode. LF is always dropped, and CR ends the line and is stripped. Other
                     ' bytes 31 or below are skipped until a printable byte starts the line, so a
-                    ' bare CR never makes an empty message.
+                    ' bare CR never makes an empty message. The modem's prompt "> " has no CR and
+                    ' ends the line by itself.
                     MyByte = MySerialPort.ReadByte()
                     If MyByte <> 10 Then
                         If (RSInMsg.Length > 0) Or (MyByte > 31) Then
                             RSInMsg = RSInMsg & Convert.ToChar(MyByte)
-                            If MyByte = 13 Then
+                            If MyByte = 13 Or RSInMsg = "> " Then
                                 MyInMsg = RSInMsg.Replace(vbCr, "")
                                 MyTimer.Stop()
                                 RSInMsg = ""
@@ -211,7 +212,9 @@ Public Class RS232
         retValue = -1
         ' Exact replies are checked first, then substrings, in this order. The first match wins,
         ' so "RING" is tested before "+CLIP".
-        If StrComp(MyInMsg, "OK") = 0 Then
+        If StrComp(MyInMsg, "> ") = 0 Then
+            retValue = &H2
+        ElseIf StrComp(MyInMsg, "OK") = 0 Then
             retValue = &H1
         Else
             If StrComp(MyInMsg, "SHUT OK") = 0 Then
