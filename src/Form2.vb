@@ -369,6 +369,7 @@ Partial Public Class Form2
 
     Public Sub New()
         InitializeComponent()
+        ' Form2_Load sets the poll interval for types 1-3; GSM TCP keeps this one.
         Timer1 = New System.Timers.Timer(9000)
     End Sub
 

@@ -47,6 +47,17 @@ Public Class Peer
         Return If(Line.Length > 0, Line.ToString, Nothing)
     End Function
 
+    ''' <summary>
+    ''' Skips the status polls up to the next other line.
+    ''' </summary>
+    Public Function Command() As String
+        Command = Receive()
+        Do While Command IsNot Nothing AndAlso (Command = "TS" OrElse Command.StartsWith("$01TS") OrElse Command = "AT+CIPSEND")
+            If Command = "AT+CIPSEND" Then Send("> ")
+            Command = Receive()
+        Loop
+    End Function
+
     Public Function ReceiveBytes(ByVal Count As Integer) As Byte()
         Dim Got As New List(Of Byte)
         Ui.Pump(Function()
