@@ -16,8 +16,8 @@ Public Class LinkTests
     ''' Starts the program with a link of the given type, answering the modem's dial first.
     ''' </summary>
     Private Sub Connect(ByVal Dial As String, ByVal Reply As String, ParamArray ByVal args() As String)
-        Dim Modem As Task = Task.Run(Sub() If Link.Receive(False) = Dial Then Link.Send(Reply & vbCrLf))
-        If Dial Is Nothing Then Modem = Task.CompletedTask
+        Dim Modem As Task = Task.CompletedTask
+        If Dial IsNot Nothing Then Modem = Task.Run(Sub() If Link.Receive(False) = Dial Then Link.Send(Reply & vbCrLf))
         MyForm = Started({args(0), Link.PortName, "9600"}.Concat(args.Skip(1)).ToArray)
         Modem.Wait()
     End Sub
