@@ -588,6 +588,7 @@ Partial Public Class Form2
         TState = State.Rcv
         Dim Phones As List(Of String()) = ParsePhones(System.Text.Encoding.ASCII.GetString(File).TrimEnd(ChrW(0)))
         Me.Invoke(New Action(Of List(Of String()))(AddressOf LoadPhones), Phones)
+        Me.Invoke(New EventHandler(AddressOf OnVersionReceived))
     End Sub
 
     Private Sub MyCom_ProgressBarUpdate(ByVal Max As UInt16, ByVal cur As UInt16) Handles MyCom.ProgressBarUpdate

@@ -44,6 +44,7 @@ Public Class LinkTests
     Private Sub ReadsTheSample()
         Read(Image.Sum(Function(b) CLng(b)))
         Assert.True(Pump(Function() MyForm.myList.Items.Count = 2 AndAlso Not MyForm.Panel1.Visible))
+        Assert.True(Pump(Function() MyForm.DialogBox.Text = "Версия: 2.1"))
         Assert.Equal({"3", "24"}, {MyForm.NCycBox.Text, MyForm.TPBox.Text})
         Assert.Equal(8162, MyForm.ProgressBar1.Maximum)
     End Sub
