@@ -1058,13 +1058,13 @@ Partial Class Form2
         '
         Me.OpenFileDialog1.AutoUpgradeEnabled = False
         Me.OpenFileDialog1.FileName = "OpenFileDialog1"
-        Me.OpenFileDialog1.InitialDirectory = "Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments)"
+        Me.OpenFileDialog1.InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments)
         '
         'SaveFileDialog1
         '
         Me.SaveFileDialog1.DefaultExt = "set"
-        Me.SaveFileDialog1.Filter = """Set files|*.set|Text files|*.txt|All files|*.*"""
-        Me.SaveFileDialog1.InitialDirectory = "Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments)"
+        Me.SaveFileDialog1.Filter = "Set files|*.set|Text files|*.txt|All files|*.*"
+        Me.SaveFileDialog1.InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments)
         '
         'myList
         '

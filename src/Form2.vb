@@ -272,9 +272,11 @@ Partial Public Class Form2
             MyCom.TCPFlag = True
             Try
                 ' TCPFlag stays raised only while the stored payload is written after the prompt.
-                ' The 50 ms pause comes before the write.
+                ' The 50 ms pause comes before the write. The payload goes out once; a later
+                ' prompt finds none.
                 Thread.Sleep(50)
                 MyCom.SendMessage(MyTCPMsg)
+                MyTCPMsg = ""
                 TState = State.Busy
             Catch ex As Exception
                 Me.Invoke(New EventHandler(AddressOf OnTcpSendError))
@@ -308,7 +310,11 @@ Partial Public Class Form2
                             Case 2, 3
                                 MyCom.SendBinary(MyBuffer, k, l)
                             Case 4
-                                MyCom.SendMessage("AT+CIPSEND" & vbCrLf)
+                                ' Each block is its own AT+CIPSEND payload, ended by Ctrl+Z. The
+                                ' prompts are read once the loop ends.
+                                MyCom.SendBinary(System.Text.Encoding.ASCII.GetBytes("AT+CIPSEND" & vbCrLf), 0, 12)
+                                MyCom.SendBinary(MyBuffer, k, l)
+                                MyCom.SendBinary({&H1A}, 0, 1)
                         End Select
                         k = k + l
                         ProgressBarCur = k
@@ -319,6 +325,7 @@ Partial Public Class Form2
                             If Panel1.Visible Then Me.Invoke(New EventHandler(AddressOf OnFileSendHidePanel))
                             Me.Invoke(New EventHandler(AddressOf OnFileSendError))
                         End If
+                        Exit While
                     End Try
                 End If
             End While

@@ -36,7 +36,7 @@ Public Class RS232
     ''' <summary>
     ''' File transfer mode. 0 means plain commands, 1 means a "SIZE=" reply starts a file download,
     ''' 2 means a "SIZE=" reply is reported as code &amp;HB. SendMessage writes only while this is
-    ''' 0.
+    ''' 0, or while TCPFlag is set.
     ''' </summary>
     Dim FD As UInt16 = 0
     Dim MyCRC As UInt32 = 0
@@ -179,7 +179,7 @@ Public Class RS232
                     End If
                 End If
                 RaiseEvent ProgressBarUpdate(FSize, FCurLen)
-                RestartTimer()
+                If GetFile Then RestartTimer()
             Else
                 Dim MyByte As Byte
                 Do
@@ -344,7 +344,7 @@ Public Class RS232
     End Sub
     Sub SendMessage(ByVal MyOutMsg As String)  'siuncia GSM
         If MySerialPort.IsOpen Then
-            If FD = &H0 Then
+            If FD = &H0 Or TCP_F Then
                 Try
                     MySerialPort.Write(MyOutMsg)
                 Catch ex As Exception

@@ -104,6 +104,18 @@ Public Class LinkTests
         Link.Send("OK" & vbCrLf)
         Assert.True(Pump(Function() MyForm.DialogBox.Text = "OK"))
         ReadsTheSample()
+        MyForm.ИзпратиСамоТелефонитеToolStripMenuItem.PerformClick()
+        Assert.Equal("WTF", Link.Command())
+        Link.Send("SIZE=8162" & vbCrLf)
+        Dim Framed As New List(Of Byte) From {26}
+        For k As Integer = 0 To 8161 Step 1024
+            Framed.AddRange(Text.Encoding.ASCII.GetBytes("AT+CIPSEND" & vbCrLf).Concat(Image.Skip(k).Take(1024)))
+            Framed.Add(26)
+        Next
+        Assert.Equal(Framed, Link.ReceiveBytes(Framed.Count))
+        Link.Send(String.Concat(Enumerable.Repeat("> ", 8)) & "OK" & vbCrLf)
+        Assert.True(Pump(Function() MyForm.DialogBox.Text = "Промените са изпратени"))
+        Assert.NotEqual("WTF", Link.Receive(Seconds:=1))
     End Sub
 
     <Fact>
@@ -162,6 +174,13 @@ Public Class LinkTests
         Assert.Equal(Image, Link.ReceiveBytes(8162))
         Link.Send("OK" & vbCrLf)
         Assert.True(Pump(Function() MyForm.DialogBox.Text = "Промените са изпратени" AndAlso Not MyForm.Panel1.Visible))
+        ' A size beyond the image makes a block's write fail: one error, and the upload stops.
+        MyForm.ИзпратиСамоТелефонитеToolStripMenuItem.PerformClick()
+        Assert.Equal("WTF", Link.Command())
+        Link.Send("SIZE=9000" & vbCrLf)
+        Assert.True(Pump(Function() MyForm.DialogBox.Text = "Грешка при изпращане на телефоните", 20))
+        Pump(Function() False, 1)
+        Assert.Single(Boxes)
     End Sub
 
     <Fact>

@@ -83,6 +83,7 @@ Public Class RS232Tests
 
     <Fact>
     Public Sub DownloadChecksTheSizeAndTheSum()
+        Com.NUTau = 300
         Com.FileDirection = 1
         Link.Send("SIZE=5 CRC=15" & vbCrLf)
         Threading.Thread.Sleep(200)
@@ -90,6 +91,7 @@ Public Class RS232Tests
         Threading.Thread.Sleep(200)
         Link.SendBytes({4, 5})
         Assert.Equal("file 1,2,3,4,5", [Next]())
+        Assert.Null([Next](1000))
 
         Com.FileDirection = 1
         Com.FileCRC = 7

@@ -13,6 +13,11 @@ Module Controller
     Dim Rssi As String = "20"
     Dim Volts As String = "12.5"
     Dim NewCode As String = ""
+    ''' <summary>
+    ''' Set while a command that came in an AT+CIPSEND payload is handled: an upload then comes in
+    ''' AT+CIPSEND payloads too, each ended by Ctrl+Z.
+    ''' </summary>
+    Dim Tcp As Boolean
 
     Sub Main(ByVal args() As String)
         If args.Length > 1 Then
@@ -104,7 +109,9 @@ Module Controller
             Console.WriteLine("> (prompt)")
             Port.Write("> ")
             Dim Payload As String = Text.Encoding.ASCII.GetString(ReadBytes(Integer.MaxValue, &H1A).ToArray)
+            Tcp = True
             Handle(Payload.Trim(ChrW(13), ChrW(10)))
+            Tcp = False
         ElseIf Cmd = "TS" Then
             Reply("TS R=" & Rssi & " U=" & Volts)
         ElseIf Cmd.StartsWith("$01TS") Then
@@ -125,7 +132,11 @@ Module Controller
             Reply("OK")
         ElseIf Cmd = "WTF" Then
             Reply("SIZE=" & ImageSize)
-            Dim Got As List(Of Byte) = ReadBytes(ImageSize, -1)
+            Dim Got As List(Of Byte) = If(Tcp, New List(Of Byte), ReadBytes(ImageSize, -1))
+            Do While Tcp AndAlso Got.Count < ImageSize AndAlso ReadCommand() = "AT+CIPSEND"
+                Port.Write("> ")
+                Got.AddRange(ReadBytes(Integer.MaxValue, &H1A))
+            Loop
             If Got.Count = ImageSize Then
                 Image = Got.ToArray
                 Console.WriteLine(PhoneText())
