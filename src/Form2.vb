@@ -201,19 +201,19 @@ Partial Public Class Form2
     ''' updates go through Invoke.
     ''' </summary>
     Private Sub Display(ByVal value As Short, ByVal Msg As String) Handles MyCom.NewDataReceived2
-        Dim lix, lixx, liy As UShort
+        Dim StartPos, EndPos As UShort
         InMsg = Msg
         If value = 10 Then
-            lix = InStr(1, InMsg, "RS", CompareMethod.Binary)
-            If lix = 1 Then
+            StartPos = InStr(1, InMsg, "RS", CompareMethod.Binary)
+            If StartPos = 1 Then
                 Try
                     InMsg = InMsg & ","
-                    lix = lix + 3
-                    lixx = InStr(lix, InMsg, ":", CompareMethod.Binary)
+                    StartPos = StartPos + 3
+                    EndPos = InStr(StartPos, InMsg, ":", CompareMethod.Binary)
                     ' Starting at the fourth character skips "RS" and one separator. If no ':'
                     ' follows, the length goes negative and throws, which lands in
                     ' OnVersionParseError.
-                    MyVersion = Mid(InMsg, lix, lixx - lix)
+                    MyVersion = Mid(InMsg, StartPos, EndPos - StartPos)
                     DeployMsg(InMsg)
                 Catch ex As Exception
                     Me.Invoke(New EventHandler(AddressOf OnVersionParseError))
@@ -231,32 +231,32 @@ Partial Public Class Form2
                     Me.Invoke(New EventHandler(AddressOf OnFileRequestError))
                 End Try
             Else
-                lix = InStr(1, InMsg, "TS", CompareMethod.Binary)
-                If lix = 1 Then
+                StartPos = InStr(1, InMsg, "TS", CompareMethod.Binary)
+                If StartPos = 1 Then
                     Try
                         ' RSSI is the text after "R=" up to the next "U". The voltage is
                         ' everything after "U=" to the end of the line.
-                        lix = InStr(1, InMsg, "R=", CompareMethod.Binary)
-                        If lix > 0 Then
-                            lix = lix + 2
-                            lixx = InStr(lix, InMsg, "U", CompareMethod.Binary)
-                            MyRSSI = Mid(InMsg, lix, lixx - lix)
+                        StartPos = InStr(1, InMsg, "R=", CompareMethod.Binary)
+                        If StartPos > 0 Then
+                            StartPos = StartPos + 2
+                            EndPos = InStr(StartPos, InMsg, "U", CompareMethod.Binary)
+                            MyRSSI = Mid(InMsg, StartPos, EndPos - StartPos)
                         End If
-                        lix = InStr(1, InMsg, "U=", CompareMethod.Binary)
-                        If lix > 0 Then
-                            lix = lix + 2
-                            MyU = Mid(InMsg, lix)
+                        StartPos = InStr(1, InMsg, "U=", CompareMethod.Binary)
+                        If StartPos > 0 Then
+                            StartPos = StartPos + 2
+                            MyU = Mid(InMsg, StartPos)
                         End If
                         Me.Invoke(New EventHandler(AddressOf OnStatusReceived))
                         TState = State.Rcv
                     Catch ex As Exception
                         Me.Invoke(New EventHandler(AddressOf OnStatusParseError))
                     End Try
-                ElseIf lix > 0 AndAlso ConType = 1 Then
-                    lix = lix + 3
-                    lixx = InStr(lix, InMsg, ":", CompareMethod.Binary)
-                    If lixx > 0 AndAlso lixx - lix > 1 Then
-                        NewCode = Mid(InMsg, lix, lixx - lix)
+                ElseIf StartPos > 0 AndAlso ConType = 1 Then
+                    StartPos = StartPos + 3
+                    EndPos = InStr(StartPos, InMsg, ":", CompareMethod.Binary)
+                    If EndPos > 0 AndAlso EndPos - StartPos > 1 Then
+                        NewCode = Mid(InMsg, StartPos, EndPos - StartPos)
                         Me.Invoke(New EventHandler(AddressOf OnNewCodeReceived))
                         LEDMode = 3840
                     End If
