@@ -286,38 +286,37 @@ Partial Public Class Form2
             Me.Invoke(New EventHandler(AddressOf OnNoResponse))
         ElseIf value = 11 Then
             TState = State.Busy
-            myI = MyCom.FileSize
-            ProgressBarMax = myI
+            UploadSize = MyCom.FileSize
+            ProgressBarMax = UploadSize
             ProgressBarCur = 0
-            Dim k, n As UShort
+            Dim Offset As UShort
             Me.Invoke(New EventHandler(AddressOf OnFileSendStarted))
-            k = 0 : n = 0
-            ' k, n and l are UShort, so positions past 65535 overflow.
-            Dim l As UShort = 1024
+            Offset = 0
+            ' Offset and BlockLength are UShort, so positions past 65535 overflow.
+            Dim BlockLength As UShort = 1024
             ' Data goes out in blocks of 1024 bytes with one second between blocks. For example,
             ' 2500 bytes go as 1024, 1024 and 452 in about three seconds. The progress bar moves
             ' after each block.
-            While myI - k > 0
-                If myI - k >= 1024 Then
-                    l = 1024
+            While UploadSize - Offset > 0
+                If UploadSize - Offset >= 1024 Then
+                    BlockLength = 1024
                 Else
-                    l = myI - k
+                    BlockLength = UploadSize - Offset
                 End If
-                If l > 0 Then
-                    n = n + l
+                If BlockLength > 0 Then
                     Try
                         Select Case ConType
                             Case 2, 3
-                                MyCom.SendBinary(MyBuffer, k, l)
+                                MyCom.SendBinary(MyBuffer, Offset, BlockLength)
                             Case 4
                                 ' Each block is its own AT+CIPSEND payload, ended by Ctrl+Z. The
                                 ' prompts are read once the loop ends.
                                 MyCom.SendBinary(System.Text.Encoding.ASCII.GetBytes("AT+CIPSEND" & vbCrLf), 0, 12)
-                                MyCom.SendBinary(MyBuffer, k, l)
+                                MyCom.SendBinary(MyBuffer, Offset, BlockLength)
                                 MyCom.SendBinary({&H1A}, 0, 1)
                         End Select
-                        k = k + l
-                        ProgressBarCur = k
+                        Offset = Offset + BlockLength
+                        ProgressBarCur = Offset
                         Me.Invoke(New EventHandler(AddressOf OnFileSendProgress))
                         Thread.Sleep(1000)
                     Catch ex As Exception
@@ -357,7 +356,7 @@ Partial Public Class Form2
     Dim MyRSSI As String = ""
     Dim MyU As String = ""
     Dim NewCode As String = ""
-    Dim myI As Integer
+    Dim UploadSize As Integer
     Dim MyBuffer() As Byte
     Dim ProgressBarMax As Integer
     Dim ProgressBarCur As Integer
