@@ -133,7 +133,7 @@ Public Class RS232
         Try
             With MySerialPort
                 .PortName = Name
-                .BaudRate = BRset.ToString
+                .BaudRate = BRset
                 .Parity = System.IO.Ports.Parity.None
                 .DataBits = 8
                 .StopBits = System.IO.Ports.StopBits.One
@@ -326,10 +326,10 @@ Public Class RS232
             End If
         End If
     End Sub
-    Sub SendBinary(ByRef Buffer() As Byte, ByVal ofset As UInt16, ByVal len As UInt16)  'siuncia MCU
+    Sub SendBinary(ByRef Buffer() As Byte, ByVal Offset As UInt16, ByVal len As UInt16)  'siuncia MCU
         If (MySerialPort.IsOpen) Then
             Try
-                MySerialPort.Write(Buffer, ofset, len)
+                MySerialPort.Write(Buffer, Offset, len)
             Catch ex As Exception
                 Throw ex
             End Try
@@ -374,11 +374,10 @@ Public Class RS232
         MyTimer.Stop()
         If MySerialPort.IsOpen = True Then
             Try
-                Dim myPort As System.Threading.Thread
                 ' Close runs on its own thread, so the caller does not wait while the port shuts
                 ' down.
-                myPort = New System.Threading.Thread(New System.Threading.ThreadStart(AddressOf CloseCom))
-                myPort.Start()
+                Dim Closer As New System.Threading.Thread(AddressOf CloseCom)
+                Closer.Start()
             Catch ex As Exception
                 Throw ex
             End Try
@@ -395,7 +394,7 @@ Public Class RS232
         MyCounter = 0
         MyTimer.Start()
     End Sub
-    Private Sub MyTimer_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyTimer.Elapsed
+    Private Sub MyTimer_Elapsed(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyTimer.Elapsed
         ' In long mode, the total wait is about Tau × LongWaitValue. With the defaults that is
         ' 1000 ms × 100 = 100 s.
         If MyLongTime = True Then
